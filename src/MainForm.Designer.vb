@@ -397,7 +397,7 @@ Partial Class MainForm
         Me.Text = "Briraria GNSS Tools"
         AddHandler Me.FormClosing, New System.Windows.Forms.FormClosingEventHandler(AddressOf Me.MainFormFormClosing)
         AddHandler Me.Load, New System.EventHandler(AddressOf Me.MainFormLoad)
-        AddHandler Me.Paint, New System.Windows.Forms.PaintEventHandler(AddressOf Me.MainFormResizeEnd)
+        AddHandler Me.ResizeEnd, New System.EventHandler(AddressOf Me.MainFormResizeEnd)
         Me.toolStrip1.ResumeLayout(False)
         Me.toolStrip1.PerformLayout()
         Me.statusStrip1.ResumeLayout(False)

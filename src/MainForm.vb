@@ -329,8 +329,12 @@ Public Class MainForm
         '''' Init serial port1
         serialPort1.ReadBufferSize = 4096
         serialPort1.WriteBufferSize = 4096
-        ' DataReceived fires once at least 20 bytes are waiting, not per byte.
-        serialPort1.ReceivedBytesThreshold = 20
+        ' DataReceived fires once at least 20 bytes are waiting, not per byte. Mono has neither this
+        ' nor DiscardNull, and never raises DataReceived (see PollSerial).
+        Try
+            serialPort1.ReceivedBytesThreshold = 20
+        Catch
+        End Try
         serialPort1.PortName = MainPortName
         serialPort1.BaudRate = MainPortSpeed
         serialPort1.StopBits = StopBits.One
@@ -338,7 +342,10 @@ Public Class MainForm
         serialPort1.ReadTimeout = 2000
         serialPort1.WriteTimeout = 2000
         serialPort1.Handshake = Handshake.XOnXOff
-        serialPort1.DiscardNull = True
+        Try
+            serialPort1.DiscardNull = True
+        Catch
+        End Try
 
         ''' Event handlers
         AddHandler serialPort1.DataReceived, AddressOf SerialPort1DataReceived ' required for string handle
@@ -360,8 +367,25 @@ Public Class MainForm
         Thread.Sleep(CInt((11000 / serialPort1.BaudRate) + 2)) ' Approximatly 2 bytes
         serialPort1.BreakState = False
         SerialWatcher = Now()
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Dim poll As New Thread(AddressOf PollSerial)
+            poll.IsBackground = True
+            poll.Start()
+        End If
         Return True
     End Function
+
+    ''' Where DataReceived is never raised (Mono), waiting bytes are handed to its handler from a
+    ''' background thread until the port closes.
+    Private Sub PollSerial()
+        Try
+            While serialPort1.IsOpen
+                If serialPort1.BytesToRead > 0 Then SerialPort1DataReceived(serialPort1, Nothing)
+                Thread.Sleep(50)
+            End While
+        Catch
+        End Try
+    End Sub
 
     Private Function CloseSerial() As Boolean
         ' Handlers are removed before the port closes, so no event runs against a closing port.
