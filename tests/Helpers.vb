@@ -8,7 +8,7 @@ Imports System.Threading
 
 Public Module Ui
     Private Host As Control
-    Private ReadOnly Closed As New HashSet(Of Form)
+    Private ReadOnly Seen As New HashSet(Of Form)
     ' Text of every message box the watcher closed, oldest first.
     Public ReadOnly Boxes As New List(Of String)
     Private Watcher As Threading.Timer
@@ -38,14 +38,14 @@ Public Module Ui
         Catch
             Exit Sub
         End Try
+        ' Asked again on every tick until it is gone: a close that comes before the box's modal
+        ' loop runs is lost.
         For Each f As Form In forms
-            If f.GetType().Name = "MessageBoxForm" Then
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
                 SyncLock Boxes
-                    If Closed.Add(f) Then
-                        Boxes.Add(CStr(GetField(f, "msgbox_text")))
-                        f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
-                    End If
+                    If Seen.Add(f) Then Boxes.Add(CStr(GetField(f, "msgbox_text")))
                 End SyncLock
+                f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
             End If
         Next
     End Sub
