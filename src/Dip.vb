@@ -77,7 +77,7 @@ Public Class Dip
             lg = DipSkt.Available
             ' Data is read only when two successive reads of Available agree.
             If lg > 0 And DipSkt.Available = lg Then
-                Dim bf(lg) As Byte
+                Dim bf(lg - 1) As Byte
                 lg = DipSkt.Receive(bf)
                 ' Raised on the background thread, so Windows Forms handlers must marshal to the
                 ' UI thread.

@@ -283,7 +283,11 @@ Public Class Ntrip
         DipSkt = state.Worksocket
 
         'Comtine par le Send apres connect pour envoi du requestt
-        bytesSent = DipSkt.EndSend(result)
+        ' A send that failed (caster gone, socket closed) must not throw on this pool thread.
+        Try
+            bytesSent = DipSkt.EndSend(result)
+        Catch
+        End Try
         SendDone.Set()
 
 
@@ -515,7 +519,8 @@ Public Class Ntrip
         Stat = False 'Tue le thread de reception des donnees RTCM
 
         Try
-            DipSkt.Shutdown(SocketShutdown.Both)
+            ' No Shutdown first: it throws once the caster has dropped the link, and the Close
+            ' after it was skipped, leaving the receive chain spinning on the open socket.
             DipSkt.Close()
             DipSkt.Dispose()
         Catch
@@ -595,8 +600,9 @@ Public Class Ntrip
         Connectdone.Reset()
 
         Try
-            DipSkt.BeginConnect(_Ipadr, _Prt, New AsyncCallback(AddressOf OpenOk), DipSkt)
+            ' Cleared first: on loopback OpenOk can run before BeginConnect returns.
             ConnectionOk = False
+            DipSkt.BeginConnect(_Ipadr, _Prt, New AsyncCallback(AddressOf OpenOk), DipSkt)
 
             ' This timer thread closes the socket after 10 s unless OpenOk has run by then.
             Dim tout As New Thread(AddressOf ConnectTimeOut)
