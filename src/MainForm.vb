@@ -969,7 +969,7 @@ Public Class MainForm
     End Sub
 
     Private Sub OpenTcpServ()
-        If Not serialPort2.IsOpen Then CloseSerial()
+        If serialPort2.IsOpen Then CloseVport()
         If TcpServ Is Nothing Then
             TcpServ = New TcpServ
             TcpServ.PortToList = TcpPort
