@@ -6,18 +6,6 @@ Imports System.Threading
 Module InfoParamTcp
     Public Const Gga As String = "$GPGGA,101530.00,4807.0381,N,00131.0004,E,4,12,0.8,52.345,M,47.123,M,1.0,0012*78"
 
-    ' StartMain again (5 times at most) while another test run's BRIRARIA.ini, a shared file, was
-    ' the one read: the port (line 8) tells them apart.
-    Public Function Start(ByVal ParamArray ini() As String) As MainForm
-        Dim main As MainForm = StartMain(ini)
-        For i As Integer = 1 To 5
-            If CStr(GetField(main, "TcpPort")) = ini(7) Then Exit For
-            CloseMain(main)
-            main = StartMain(ini)
-        Next
-        Return main
-    End Function
-
     ' Every text in the Info window, "|"-separated.
     Public Function Shown(ByVal main As MainForm) As String
         Return Run(Function() "|" & String.Join("|", Texts(CType(GetField(main, "GpStat"), Form))) & "|")
@@ -68,7 +56,7 @@ Public Class InfoGNSSTests
     Public Sub ShowsSentencesAndHeightByHandAndIgnoresCutGga()
         ' TCP mode (no virtual port boxes), feet, ellipsoid, antenna offset 1.5 m.
         Using rx As New Receiver(Gga, "$GPGGA,101531.00,4807.0381,S,00131.0004,W,1,09,0.9", "$GPVTG,054.7,T,,M,0.27,N,0.50,K,D*0E", "$GPGST,101530.00,0.6,0.012,0.009,35.2,0.011,0.010,0.021*6B")
-            Dim main As MainForm = Start("-1", "7", "3.2808399", "Ellipsoid", "1.5", "False", "True", "23210")
+            Dim main As MainForm = StartMain("-1", "7", "3.2808399", "Ellipsoid", "1.5", "False", "True", "23210")
             Try
                 Connect(main, rx.Port)
                 Assert.True(WaitFor(Function() Shown(main).Contains("RTK fixed") And Shown(main).Contains("0.021 m")))
@@ -90,7 +78,7 @@ Public Class ParametersTests
     <Fact>
     Public Sub OkSwitchesToTcpServerAndNewHeight()
         Using rx As New Receiver()
-            Dim main As MainForm = Start("-1", "7", "1", "MSL", "0", "False", "False", "23230")
+            Dim main As MainForm = StartMain("-1", "7", "1", "MSL", "0", "False", "False", "23230")
             Try
                 Connect(main, rx.Port)
                 Assert.True(WaitFor(Function() Shown(main).Contains("|52.345 m|")))
@@ -110,7 +98,7 @@ Public Class ParametersTests
 
     <Fact>
     Public Sub BadOffsetRefusedAndCancelOrCloseBoxKeepValues()
-        Dim main As MainForm = Start("-1", "7", "1", "MSL", "0", "False", "False", "23240")
+        Dim main As MainForm = StartMain("-1", "7", "1", "MSL", "0", "False", "False", "23240")
         Try
             Dim p As Parameters = OpenParameters(main)
             Dim n As Integer = BoxCount()
@@ -135,7 +123,7 @@ Public Class TcpServTests
     <Fact>
     Public Sub RelaysToClientsDropsGoneOneStopsOnDisconnect()
         Using rx As New Receiver()
-            Dim main As MainForm = Start("-1", "7", "1", "MSL", "0", "False", "True", "23220")
+            Dim main As MainForm = StartMain("-1", "7", "1", "MSL", "0", "False", "True", "23220")
             Try
                 Connect(main, rx.Port)
                 Assert.Equal("TcpServer on 127.0.0.1 Port : 23220", Status(main))
