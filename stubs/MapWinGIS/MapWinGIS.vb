@@ -9,21 +9,15 @@ Imports System.Net
 Namespace MapWinGIS
 
     Public Enum tkDrawReferenceList
-        dlScreenReferencedList = 0
         dlSpatiallyReferencedList = 1
     End Enum
 
     Public Enum tkCursorMode
-        cmZoomIn = 0
-        cmZoomOut = 1
         cmPan = 2
-        cmSelection = 3
-        cmNone = 4
         cmMeasure = 5
     End Enum
 
     Public Enum tkUnitsOfMeasure
-        umDecimalDegrees = 0
         umMeters = 6
     End Enum
 
@@ -61,28 +55,19 @@ Namespace MapWinGIS
         Private ReadOnly _MaxCacheSize As New Dictionary(Of Integer, Double)
         Public Property DiskCacheFilename As String = ""
 
-        Public Property UseCache(ByVal cacheType As Integer) As Boolean
-            Get
-                Return _UseCache.ContainsKey(cacheType) AndAlso _UseCache(cacheType)
-            End Get
+        Public WriteOnly Property UseCache(ByVal cacheType As Integer) As Boolean
             Set(ByVal value As Boolean)
                 _UseCache(cacheType) = value
             End Set
         End Property
 
-        Public Property DoCaching(ByVal cacheType As Integer) As Boolean
-            Get
-                Return _DoCaching.ContainsKey(cacheType) AndAlso _DoCaching(cacheType)
-            End Get
+        Public WriteOnly Property DoCaching(ByVal cacheType As Integer) As Boolean
             Set(ByVal value As Boolean)
                 _DoCaching(cacheType) = value
             End Set
         End Property
 
-        Public Property MaxCacheSize(ByVal cacheType As Integer) As Double
-            Get
-                Return If(_MaxCacheSize.ContainsKey(cacheType), _MaxCacheSize(cacheType), 0)
-            End Get
+        Public WriteOnly Property MaxCacheSize(ByVal cacheType As Integer) As Double
             Set(ByVal value As Double)
                 _MaxCacheSize(cacheType) = value
             End Set
@@ -147,40 +132,28 @@ Namespace AxMapWinGIS
             DoubleBuffered = True
         End Sub
 
-        Public Property Latitude As Double
-            Get
-                Return _Latitude
-            End Get
+        Public WriteOnly Property Latitude As Double
             Set(ByVal value As Double)
                 _Latitude = value
                 Invalidate()
             End Set
         End Property
 
-        Public Property Longitude As Double
-            Get
-                Return _Longitude
-            End Get
+        Public WriteOnly Property Longitude As Double
             Set(ByVal value As Double)
                 _Longitude = value
                 Invalidate()
             End Set
         End Property
 
-        Public Property CurrentZoom As Integer
-            Get
-                Return _CurrentZoom
-            End Get
+        Public WriteOnly Property CurrentZoom As Integer
             Set(ByVal value As Integer)
                 _CurrentZoom = value
                 Invalidate()
             End Set
         End Property
 
-        Public Property ShapeLayerLineColor(ByVal layerHandle As Integer) As UInt32
-            Get
-                Return If(ShapeLines.ContainsKey(layerHandle), ShapeLines(layerHandle), 0UI)
-            End Get
+        Public WriteOnly Property ShapeLayerLineColor(ByVal layerHandle As Integer) As UInt32
             Set(ByVal value As UInt32)
                 ShapeLines(layerHandle) = value
             End Set
