@@ -107,6 +107,14 @@ Public Module Ui
         FindField(obj.GetType(), name).SetValue(obj, value)
     End Sub
 
+    ' Types into a box of a window or control and runs one of its handlers.
+    Public Sub Press(ByVal target As Object, ByVal box As String, ByVal text As String, ByVal handler As String)
+        Run(Sub()
+                CType(GetField(target, box), Control).Text = text
+                CallPrivate(target, handler, target, EventArgs.Empty)
+            End Sub)
+    End Sub
+
     Public Function CallPrivate(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Dim m As MethodInfo = obj.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
         Return m.Invoke(obj, args)

@@ -46,7 +46,7 @@ Module InfoParamTcp
         Return Run(Function() CType(GetField(main, "toolStripStatusLabel3"), ToolStripStatusLabel).Text)
     End Function
 
-    Public Sub Press(ByVal f As Form, ByVal button As String)
+    Public Sub PressButton(ByVal f As Form, ByVal button As String)
         Run(Sub() CType(GetField(f, button), Button).PerformClick())
     End Sub
 End Module
@@ -84,7 +84,7 @@ Public Class ParametersTests
                 Assert.True(WaitFor(Function() Shown(main).Contains("|52.345 m|")))
                 Dim p As Parameters = OpenParameters(main)
                 Run(Sub() Choose(p, "1.5", "radioButton2", "radioButton4", "radioButton6"))
-                Press(p, "button1")
+                PressButton(p, "button1")
                 Assert.Contains("|321.417 ft|", Shown(main))
                 Assert.Equal("TcpServer on 127.0.0.1 Port : 23230", Status(main))
                 Using c As New TcpClient("127.0.0.1", 23230)
@@ -103,10 +103,10 @@ Public Class ParametersTests
             Dim p As Parameters = OpenParameters(main)
             Dim n As Integer = BoxCount()
             Run(Sub() Choose(p, "abc", "radioButton2", "radioButton4", "radioButton6"))
-            Press(p, "button1")
+            PressButton(p, "button1")
             Assert.True(BoxSeen("Invalid antenna offset", n))
             Assert.True(Run(Function() p.Visible))
-            Press(p, "button2")
+            PressButton(p, "button2")
             p = OpenParameters(main)
             Run(Sub() Choose(p, "2", "radioButton2", "radioButton4", "radioButton6"))
             Run(Sub() p.Close())

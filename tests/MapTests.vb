@@ -40,13 +40,6 @@ Public Class MapTests
         Return Run(Function() GetField(Layer(map, field)(i), member))
     End Function
 
-    Private Shared Sub Press(ByVal logger As Object, ByVal box As String, ByVal text As String, ByVal handler As String)
-        Run(Sub()
-                CType(GetField(logger, box), TextBox).Text = text
-                CallPrivate(logger, handler, logger, EventArgs.Empty)
-            End Sub)
-    End Sub
-
     <Fact>
     Public Sub FixDrawsTrackShowsInLoggerAndCommandGoesOut()
         Using rx As New Receiver()

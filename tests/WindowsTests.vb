@@ -14,14 +14,6 @@ Public Class WindowsTests
         Return Run(Function() CType(GetField(f, name), Control).Text)
     End Function
 
-    ' Types into a box of the window and presses one of its buttons.
-    Private Shared Sub Press(ByVal f As Form, ByVal box As String, ByVal text As String, ByVal handler As String)
-        Run(Sub()
-                CType(GetField(f, box), Control).Text = text
-                CallPrivate(f, handler, f, EventArgs.Empty)
-            End Sub)
-    End Sub
-
     ' An NMEA sentence with its checksum.
     Private Shared Function Nmea(ByVal body As String) As String
         Dim x As Integer = 0

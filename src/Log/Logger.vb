@@ -65,7 +65,12 @@ Namespace Log
 
         Public WriteOnly Property GST As String
             Set(ByVal value As String)
-                Accuracy = Alarm.HorizontalAccuracy(value).ToString("0.000", CultureInfo.InvariantCulture)
+                Try
+                    Accuracy = Alarm.HorizontalAccuracy(value).ToString("0.000", CultureInfo.InvariantCulture)
+                Catch
+                    ' Empty deviations (no fix yet): accuracy unknown.
+                    Accuracy = ""
+                End Try
                 label9.Text = Accuracy & " m"
             End Set
         End Property
