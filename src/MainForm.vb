@@ -330,7 +330,7 @@ Public Class MainForm
         serialPort1.ReadBufferSize = 4096
         serialPort1.WriteBufferSize = 4096
         ' DataReceived fires once at least 20 bytes are waiting, not per byte. Mono has neither this
-        ' nor DiscardNull, and never raises DataReceived (see PollSerial).
+        ' nor DiscardNull, and never raises DataReceived or PinChanged (see PollSerial).
         Try
             serialPort1.ReceivedBytesThreshold = 20
         Catch
@@ -375,11 +375,16 @@ Public Class MainForm
         Return True
     End Function
 
-    ''' Where DataReceived is never raised (Mono), waiting bytes are handed to its handler from a
-    ''' background thread until the port closes.
+    ''' Where DataReceived and PinChanged are never raised (Mono), waiting bytes and a change of
+    ''' carrier are handed to their handlers from a background thread until the port closes.
     Private Sub PollSerial()
         Try
+            Dim Cd As Boolean = serialPort1.CDHolding
             While serialPort1.IsOpen
+                If serialPort1.CDHolding <> Cd Then
+                    Cd = Not Cd
+                    SerialPort1PinChanged(serialPort1, Nothing)
+                End If
                 If serialPort1.BytesToRead > 0 Then SerialPort1DataReceived(serialPort1, Nothing)
                 Thread.Sleep(50)
             End While
@@ -391,7 +396,11 @@ Public Class MainForm
         ' Handlers are removed before the port closes, so no event runs against a closing port.
         RemoveHandler serialPort1.DataReceived, AddressOf SerialPort1DataReceived
         RemoveHandler serialPort1.PinChanged, AddressOf SerialPort1PinChanged
-        serialPort1.Handshake = Handshake.None
+        ' A port whose device or link is gone refuses its settings; it is closed all the same.
+        Try
+            serialPort1.Handshake = Handshake.None
+        Catch
+        End Try
         System.Windows.Forms.Application.DoEvents()
         Thread.Sleep(1000)
         If serialPort1.IsOpen Then serialPort1.Close()
