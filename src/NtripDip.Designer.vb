@@ -51,7 +51,6 @@ Partial Class NtripDip
         Me.comboBox1.Name = "comboBox1"
         Me.comboBox1.Size = New System.Drawing.Size(90, 21)
         Me.comboBox1.TabIndex = 1
-        AddHandler Me.comboBox1.SelectedIndexChanged, AddressOf Me.ComboBox1SelectedIndexChanged
         '
         'checkBox1
         '

@@ -51,15 +51,6 @@ Public Class NtripDip
         CloseNtrip()
     End Sub
 
-    Private Sub ComboBox1SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' Login and mountpoint are NTRIP only.
-        Dim nt As Boolean = comboBox1.SelectedIndex = 0
-        textBox3.Enabled = nt
-        textBox4.Enabled = nt
-        listBox1.Enabled = nt
-        button1.Enabled = nt
-    End Sub
-
     ' Source table
     Private Sub Button1Click(ByVal sender As Object, ByVal e As EventArgs)
         Ntr.IpAdr = textBox1.Text
