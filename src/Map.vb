@@ -127,8 +127,8 @@ Public Class Map
             If _GGA <> "" Then
                 Dim TrameASC() As String = _GGA.Split(",")
                 If TrameASC(2) <> "" Then
-                    axMap1.Latitude = ConvertToDDdd(TrameASC(2), TrameASC(3))
-                    axMap1.Longitude = ConvertToDDdd(TrameASC(4), TrameASC(5))
+                    axMap1.Latitude = InfoGNSS.Degrees(TrameASC(2), TrameASC(3))
+                    axMap1.Longitude = InfoGNSS.Degrees(TrameASC(4), TrameASC(5))
                     axMap1.CurrentZoom = 12
                 End If
             Else
@@ -253,8 +253,8 @@ Public Class Map
         ' zero.
         If TrameASC(2) <> "" Then
 
-            Lat = ConvertToDDdd(TrameASC(2), TrameASC(3))
-            Lon = ConvertToDDdd(TrameASC(4), TrameASC(5))
+            Lat = InfoGNSS.Degrees(TrameASC(2), TrameASC(3))
+            Lon = InfoGNSS.Degrees(TrameASC(4), TrameASC(5))
 
 
             axMap1.DegreesToProj(Lon, Lat, Xc, Yc)

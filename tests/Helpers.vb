@@ -103,10 +103,6 @@ Public Module Ui
         Return FindField(obj.GetType(), name).GetValue(obj)
     End Function
 
-    Public Sub SetField(ByVal obj As Object, ByVal name As String, ByVal value As Object)
-        FindField(obj.GetType(), name).SetValue(obj, value)
-    End Sub
-
     ' Types into a box of a window or control and runs one of its handlers.
     Public Sub Press(ByVal target As Object, ByVal box As String, ByVal text As String, ByVal handler As String)
         Run(Sub()

@@ -119,20 +119,21 @@ Public Class ConnectTests
 
     <Fact>
     Public Sub LostLinkAsksToReconnectAndCancelClosesThePort()
-        Dim rx As New Receiver()
-        Dim main As MainForm = StartMain()
-        Try
-            Connect(main, rx.Port)
-            Dim port As IO.Ports.SerialPort = CType(GetField(main, "serialPort1"), IO.Ports.SerialPort)
-            Assert.True(WaitFor(Function() GetField(main, "GGA") IsNot Nothing))
-            Dim since As Integer = BoxCount()
-            ' The receiver goes away: the carrier drops. The watcher answers Cancel.
-            rx.Dispose()
-            Assert.True(BoxSeen("BlueTooth connection lost !", since))
-            Assert.True(WaitFor(Function() Not port.IsOpen))
-        Finally
-            CloseMain(main)
-        End Try
+        Using rx As New Receiver()
+            Dim main As MainForm = StartMain()
+            Try
+                Connect(main, rx.Port)
+                Dim port As IO.Ports.SerialPort = CType(GetField(main, "serialPort1"), IO.Ports.SerialPort)
+                Assert.True(WaitFor(Function() GetField(main, "GGA") IsNot Nothing))
+                Dim since As Integer = BoxCount()
+                ' The receiver goes away: the carrier drops. The watcher answers Cancel.
+                rx.Dispose()
+                Assert.True(BoxSeen("BlueTooth connection lost !", since))
+                Assert.True(WaitFor(Function() Not port.IsOpen))
+            Finally
+                CloseMain(main)
+            End Try
+        End Using
     End Sub
 
     <Fact>
