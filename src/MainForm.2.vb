@@ -123,20 +123,20 @@ Public Class MainForm
             Application.DoEvents()
         Else : timer2.Enabled = False
             SerFlag = True
+            If TcpCon IsNot Nothing Then TcpCon.CloseNtrip()
             ' Closing serialPort1 ends the RecData loop, which tests IsOpen.
             Try
                 serialPort1.DiscardInBuffer()
                 serialPort1.DiscardOutBuffer()
                 serialPort1.Close()
-                If TcpCon IsNot Nothing Then TcpCon.CloseNtrip()
             Catch
             End Try
 
             toolStripTextBox1.Text = "Not Connected"
             toolStripButton2.Image = imageList1.Images(2)
-            If Not IsTcp Then
-                CloseVport()
-            Else
+            ' The mode may have changed in the parameters since connect: what is open is closed.
+            If serialPort2.IsOpen Then CloseVport()
+            If TcpServ IsNot Nothing Then
                 TcpServ.StopServer()
                 TcpServ = Nothing
             End If
@@ -626,14 +626,14 @@ Public Class MainForm
 
             End Try
         End If
-        If IsTcp Then
+        If TcpServ IsNot Nothing Then
             TcpServ.SendData(Buffer & vbCrLf)
         End If
-        ' Only text with both "$" and "*" is treated as a sentence. tmpArr(0) is the whole first
-        ' field, so only "$GPGGA", "$GPVTG" and "$GPGST" match, not other talker prefixes.
+        ' Only text with both "$" and "*" is treated as a sentence. The type follows the two-letter
+        ' talker of the first field, so "$GNGGA" is a GGA as "$GPGGA" is.
         If Buffer.Contains("*") And Buffer.Contains("$") Then
-            Select Case tmpArr(0)
-                Case "$GPGGA"
+            Select Case Mid(tmpArr(0), 4)
+                Case "GGA"
                     GGA = Buffer
                     If TcpCon IsNot Nothing Then TcpCon.NtripGGA = GGA
                     If Alerte IsNot Nothing Then Alerte.Gga = GGA
@@ -643,11 +643,11 @@ Public Class MainForm
                     toolStripStatusLabel1.Image = imageList1.Images(1)
                     If Term IsNot Nothing Then Term.Nmea = Buf2
                     Buf2 = ""
-                Case "$GPVTG"
+                Case "VTG"
                     Vtg = Buffer
                     If Mapw IsNot Nothing Then Mapw.VTG = Vtg
 
-                Case "$GPGST"
+                Case "GST"
                     Gst = Buffer
                     If Alerte IsNot Nothing Then Alerte.Gst = Gst
                     If Mapw IsNot Nothing Then Mapw.GST = Gst
@@ -670,6 +670,10 @@ Public Class MainForm
             Threading.Thread.Sleep(1000)
             Try
                 serialPort1.Open()
+                ' Closing ended the RecData thread, so the reopened port gets a new one.
+                Dim rSerTh As New Threading.Thread(AddressOf RecData)
+                rSerTh.IsBackground = True
+                rSerTh.Start()
                 Threading.Thread.Sleep(10000)
                 SerialWatcher = Now
             Catch
@@ -715,11 +719,16 @@ Public Class MainForm
         Dim ActVer As String() = Application.ProductVersion.Split(CType(".", Char))
 
         Dim Resp As MsgBoxResult = MsgBoxResult.Cancel
-        ' Only the first two version parts are compared. Example: server 2.3 against running 2.1
-        ' prompts the user.
-        If (CInt(NewVersion(0)) > CInt(ActVer(0))) Or (CInt(NewVersion(1)) > CInt(ActVer(1))) Then
-            Resp = MsgBox("New version available !" & vbCrLf & "Go now on BRIRARIA website for download ?", MsgBoxStyle.OkCancel, "BrirariaGNSS")
-        End If
+        ' Only the first two version parts are compared, the major part first. Example: server 2.3
+        ' against running 2.1 prompts the user; 1.9 against 2.1 doesn't. A version that can't be
+        ' compared ends the check.
+        Try
+            If (CInt(NewVersion(0)) > CInt(ActVer(0))) OrElse (CInt(NewVersion(0)) = CInt(ActVer(0)) AndAlso CInt(NewVersion(1)) > CInt(ActVer(1))) Then
+                Resp = MsgBox("New version available !" & vbCrLf & "Go now on BRIRARIA website for download ?", MsgBoxStyle.OkCancel, "BrirariaGNSS")
+            End If
+        Catch
+            Exit Sub
+        End Try
 
         If Resp = MsgBoxResult.Ok Then Process.Start("http://www.vendor.example/download/")
 

@@ -302,6 +302,7 @@ Public Class MainForm
             ToolStripButton6Click(Me, e)
             Application.DoEvents()
         Else ' disconnect
+            timer2.Enabled = False
             ' The correction stream stops before the receiver port closes.
             If TcpCon IsNot Nothing Then
                 TcpCon.CloseNtrip()
@@ -355,6 +356,9 @@ Public Class MainForm
         Try
             serialPort1.Open()
         Catch ex As Exception
+            ' The handlers go with the failed open, so the next connect doesn't add them twice.
+            RemoveHandler serialPort1.DataReceived, AddressOf SerialPort1DataReceived
+            RemoveHandler serialPort1.PinChanged, AddressOf SerialPort1PinChanged
             If ManOpen Then MsgBox("Can't open Serial port" & vbCrLf & "Pls check & retry", MsgBoxStyle.Critical, "BRIRARIA GNSS Tools")
             Return False
         End Try
@@ -424,7 +428,7 @@ Public Class MainForm
             ' "$GPGGA,...*68" CRLF "$GPVTG,20" the parts are "$GPGGA,...*68" CR and "$GPVTG,20".
             ' Only the first is dispatched.
             Dim RdtaA() As String = Split(Rdta, vbLf)
-            For Each ash As String In RdtaA
+            For Each ash As String In RdtaA.Take(UBound(RdtaA))
                 ' Needing both "$" and CR skips empty parts and any fragment cut off before its
                 ' line end.
                 If ash.Contains("$") And ash.Contains(vbCr) Then
@@ -484,8 +488,9 @@ Public Class MainForm
         '$GPGGA,191323.50,4748.904235,N,00230.350103,E,1,04,16.1,90.4328,M,51.2811,M,,*68
         '$GPGST,161049.50,0.878,0.767,,,,0.990,0.292*5A
         '$GPVTG,200.89,T,,M,0.03,N,0.06,K*41
-        Select Case Tab(0)
-            Case "$GPGGA" ' Buffer = GGA
+        ' The sentence type follows the two-letter talker ($GP, $GN, $GL...).
+        Select Case Mid(Tab(0), 4)
+            Case "GGA" ' Buffer = GGA
                 GGA = Buffer
                 If TcpCon IsNot Nothing Then TcpCon.NtripGGA = GGA
                 If Alerte IsNot Nothing Then Alerte.Gga = GGA
@@ -495,10 +500,10 @@ Public Class MainForm
                 ' Green on each GGA. Timer1 turns it red every second, so it stays green only
                 ' while GGA keeps arriving.
                 toolStripStatusLabel1.Image = imageList1.Images(1)
-            Case "$GPVTG"
+            Case "VTG"
                 Vtg = Buffer
                 If Mapw IsNot Nothing Then Mapw.VTG = Vtg
-            Case "$GPGST"
+            Case "GST"
                 Gst = Buffer
                 If Alerte IsNot Nothing Then Alerte.Gst = Gst
                 If Mapw IsNot Nothing Then Mapw.GST = Gst
@@ -549,7 +554,7 @@ Public Class MainForm
         End While
         If Not serialPort1.IsOpen Then
             Dim unms As New Message
-            unms.Msg = "Can't re-open serial port !" & vbCrLf & "Attempt=" + (Esd + 1).ToString
+            unms.Msg = "Can't re-open serial port !" & vbCrLf & "Attempt=" + Esd.ToString
             unms.Show()
             System.Windows.Forms.Application.DoEvents()
             ' The label still reads "Connected", so this call takes the disconnect branch. It
@@ -842,8 +847,13 @@ Public Class MainForm
 
         ThisVer = Application.ProductVersion.Split(".")
         Answr = MsgBoxResult.Cancel
-        ' Prompts when the remote major or minor part is greater than the local one.
-        If CInt(Vers(0)) > CInt(ThisVer(0)) Or CInt(Vers(1)) > CInt(ThisVer(1)) Then Answr = MsgBox("New version available !" & vbCrLf & "Go now on BRIRARIA website for download ?", MsgBoxStyle.OkCancel, "BrirariaGNSS")
+        ' Prompts when the remote major part is greater than the local one, or equal with a greater
+        ' minor part. A version that can't be compared ends the check.
+        Try
+            If CInt(Vers(0)) > CInt(ThisVer(0)) OrElse (CInt(Vers(0)) = CInt(ThisVer(0)) AndAlso CInt(Vers(1)) > CInt(ThisVer(1))) Then Answr = MsgBox("New version available !" & vbCrLf & "Go now on BRIRARIA website for download ?", MsgBoxStyle.OkCancel, "BrirariaGNSS")
+        Catch
+            Exit Sub
+        End Try
         If Answr = MsgBoxResult.Ok Then
             Process.Start("http://downloads.example/download-app-soft/")
         End If

@@ -118,6 +118,20 @@ Public Class ConnectTests
     End Sub
 
     <Fact>
+    Public Sub GgaOfAnotherTalkerIsTakenAsTheGga()
+        Const GnGga As String = "$GNGGA,101530.00,4807.0381,N,00131.0004,E,4,12,0.8,52.345,M,47.123,M,1.0,0012*66"
+        Using rx As New Receiver(GnGga)
+            Dim main As MainForm = StartMain()
+            Try
+                Connect(main, rx.Port)
+                Assert.True(WaitFor(Function() CStr(GetField(main, "GGA")) = GnGga))
+            Finally
+                CloseMain(main)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LostLinkAsksToReconnectAndCancelClosesThePort()
         Using rx As New Receiver()
             Dim main As MainForm = StartMain()
