@@ -170,13 +170,14 @@ Public Class Map
     '   Convertit les degrés minute en degrés decimaux
     ' --------------------------------------------------------
 
-    Private Function ConvertToDDdd(ByVal Valeur As String, ByVal Sgn As String) As Single
+    Private Function ConvertToDDdd(ByVal Valeur As String, ByVal Sgn As String) As Double
         Dim deg, mtemp As Double
         Dim min2 As Double
 
         ' NMEA packs degrees and minutes as dddmm.mmmm. For example "4807.038" gives 48.07038, so
-        ' 48 degrees and 7.038 minutes, which is 48 + 7.038/60 = 48.1173.
-        mtemp = CDbl(Valeur) / 100
+        ' 48 degrees and 7.038 minutes, which is 48 + 7.038/60 = 48.1173. NMEA always writes a
+        ' decimal point, whatever the regional settings.
+        mtemp = Double.Parse(Valeur, Globalization.CultureInfo.InvariantCulture) / 100
         deg = Math.Truncate(mtemp)
         min2 = (mtemp - deg)
 
@@ -187,9 +188,7 @@ Public Class Map
         ' Any other hemisphere letter, including an empty one, leaves the value positive.
         If Sgn = "S" Or Sgn = "W" Then deg = -deg
 
-        ' The result is narrowed to Single, so only about seven significant digits of the decimal
-        ' degrees survive.
-        Return CSng(deg)
+        Return deg
 
     End Function
 
@@ -219,9 +218,9 @@ Public Class Map
                 Try
 
                     ' In a sourcetable STR line, field 9 is latitude and field 10 longitude in
-                    ' decimal degrees. The label shows field 2 above field 1.
-                    Lat = StrData(9)
-                    Lon = StrData(10)
+                    ' decimal degrees, with a decimal point. The label shows field 2 above field 1.
+                    Lat = Double.Parse(StrData(9), Globalization.CultureInfo.InvariantCulture)
+                    Lon = Double.Parse(StrData(10), Globalization.CultureInfo.InvariantCulture)
                     axMap1.DegreesToProj(Lon, Lat, X, Y)
                     axMap1.DrawPointEx(NTRIPlayer, X, Y, 5, ColorP1)
                     axMap1.DrawLabelEx(NTRIPlayer, StrData(2) & ControlChars.CrLf & StrData(1), X, Y + 20, 0)
@@ -292,12 +291,12 @@ Public Class Map
         SeedLayer = axMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
         For Each data As String In DtaList
 
-            ' Each entry is expected as name,latitude,longitude. There is no Try here, so a
-            ' malformed entry throws.
+            ' Each entry is expected as name,latitude,longitude, written with a decimal point. There
+            ' is no Try here, so a malformed entry throws.
             Tdata = data.Split(",")
 
             ' DegreesToProj takes longitude first, which is why field 2 comes before field 1.
-            axMap1.DegreesToProj(CDbl(Tdata(2)), CDbl(Tdata(1)), X, Y)
+            axMap1.DegreesToProj(Double.Parse(Tdata(2), Globalization.CultureInfo.InvariantCulture), Double.Parse(Tdata(1), Globalization.CultureInfo.InvariantCulture), X, Y)
             axMap1.DrawPointEx(SeedLayer, X, Y, 5, ColorP1)
             axMap1.DrawLabelEx(SeedLayer, Tdata(0), X, Y + 20, 0)
 

@@ -97,6 +97,24 @@ Public Class MapTests
         End Using
     End Sub
 
+    ' The source table and the points file write a decimal point whatever the culture.
+    <Fact>
+    Public Sub StationsAndStoredPointsKeepTheirPlaceUnderACommaCulture()
+        File.WriteAllLines(Pts, {"Briraria GNSS Tools", "Base 1,48.11730167,1.51667333,52.345,0.015"})
+        ' The culture flows from this thread into what runs on the UI thread.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            WithMap(Sub(main, map)
+                        Assert.Equal(1.51667333, CDbl(Drawn(map, "SeedLayer", 0, "X")), 6)
+                        Run(Sub() CallPrivate(main, "NtriptabRec", "STR;MNT2;Nantes;RTCM 3;1004(1);2;GPS;NET;FRA;47.2;-1.5;0" & vbCrLf))
+                        Assert.Equal(47.2, CDbl(Drawn(map, "NTRIPlayer", 0, "Y")))
+                    End Sub)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MeasureSwitchesCursorModeAndBack()
         WithMap(Sub(main, map)
