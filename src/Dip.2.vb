@@ -38,7 +38,7 @@ Public Class Dip
         ' Parse throws outside the Try; only a failed Connect returns False.
         Dim Ep As New IPEndPoint(IPAddress.Parse(_Adr), _Port)
         DipSkt = New Socket(Ep.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
-        Try : DipSkt.Connect(Ep) : Catch ex As Exception : Return False : End Try : Stat = True
+        Try : DipSkt.Connect(Ep) : Catch ex As Exception : DipSkt.Close() : Return False : End Try : Stat = True
         RcvThread = New Thread(AddressOf GetDtaSkt) : RcvThread.Start() : _Run = True : Return True
     End Function
 

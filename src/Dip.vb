@@ -44,6 +44,7 @@ Public Class Dip
         Try
             DipSkt.Connect(Ep)
         Catch ex As Exception
+            DipSkt.Close()
             Return False
         End Try
         Stat = True
@@ -73,18 +74,22 @@ Public Class Dip
         Dim lg As Integer = 0
         DipSkt.ReceiveTimeout = 100
         'While the reading is running continue in background
-        While Stat
-            lg = DipSkt.Available
-            ' Data is read only when two successive reads of Available agree.
-            If lg > 0 And DipSkt.Available = lg Then
-                Dim bf(lg - 1) As Byte
-                lg = DipSkt.Receive(bf)
-                ' Raised on the background thread, so Windows Forms handlers must marshal to the
-                ' UI thread.
-                RaiseEvent DipRec(Me, bf)
-            End If
-            Thread.Sleep(250)
-        End While
+        ' CloseDip may close the socket while a pass uses it; the reader then ends.
+        Try
+            While Stat
+                lg = DipSkt.Available
+                ' Data is read only when two successive reads of Available agree.
+                If lg > 0 And DipSkt.Available = lg Then
+                    Dim bf(lg - 1) As Byte
+                    lg = DipSkt.Receive(bf)
+                    ' Raised on the background thread, so Windows Forms handlers must marshal to the
+                    ' UI thread.
+                    RaiseEvent DipRec(Me, bf)
+                End If
+                Thread.Sleep(250)
+            End While
+        Catch
+        End Try
     End Sub
 
 End Class

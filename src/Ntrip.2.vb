@@ -132,6 +132,7 @@ Public Class Ntrip
         Try
             DipSkt.BeginSend(req, 0, req.Length, SocketFlags.None, AddressOf HaveBeenSend, state)
         Catch ex As Exception
+            RaiseEvent NtripAccepted(Me, "Nok", "No Connection !")
         End Try
     End Sub
     Private Sub Isopen()
@@ -201,6 +202,8 @@ Public Class Ntrip
             DipSkt = _socket
         Catch
             MsgBox("Socket Error !", MsgBoxStyle.Critical, "Briraria GNSS Tools")
+            ' The caller closes the link on this answer.
+            RaiseEvent NtripAccepted(Me, "Nok", "Socket Error !")
             Exit Sub
         End Try
         ImgIsopen()
@@ -210,7 +213,11 @@ Public Class Ntrip
         ' classed by the first test it meets, so END wins over UNAUTHORIZED and OK.
         Dim state As StateObject = DirectCast(result.AsyncState, StateObject)
         DipSkt = state.Worksocket
-        Dim bytesSent As Integer = DipSkt.EndSend(result)
+        ' A send that failed (caster gone, socket closed) must not throw on this pool thread.
+        Try
+            Dim bytesSent As Integer = DipSkt.EndSend(result)
+        Catch
+        End Try
         SendDone.Set()
     End Sub
     Private Sub HaveBeenReceived(result As IAsyncResult)
@@ -221,6 +228,7 @@ Public Class Ntrip
         Try
             bytesread = DipSkt.EndReceive(result)
         Catch
+            If WaitForAnswer Then RaiseEvent NtripAccepted(Me, "Nok", "No Connection !")
             Exit Sub
         End Try
         If WaitForAnswer Then
@@ -238,13 +246,13 @@ Public Class Ntrip
                 End If
                 If Rsp.Contains("OK") Then
                     RaiseEvent NtripAccepted(Me, "Ok", "AUTHORIZED")
+                    _Run = True
+                    ' With Rsynch the caller reads by polling ReadSync, so no reader of ours runs.
                     If Not _Rsynch Then
                         state.Worksocket = DipSkt
                         DipSkt.BeginReceive(state.buffer, 0, 1024, SocketFlags.None, AddressOf CorrectionReceived, state)
                     Else
                         Stat = True
-                        Dim TJob As New Thread(AddressOf GetDtaSkt)
-                        TJob.Start()
                     End If
                 End If
             End If
@@ -331,7 +339,7 @@ Public Class Ntrip
         Try
             dpSkt.Connect(ipepS)
         Catch ex As SocketException
-
+            dpSkt.Close()
             Return False
         End Try
 
@@ -345,9 +353,9 @@ Public Class Ntrip
         While Not ((ix <> 0) Or (delay > 10000))
             System.Windows.Forms.Application.DoEvents()
             Try
+                ' The buffer is one byte longer than Available; only the bytes received are kept.
                 ReDim BigMsg(dpSkt.Available)
-                dpSkt.Receive(BigMsg)
-                Msg = Msg + Encoding.ASCII.GetString(BigMsg, 0, BigMsg.Length)
+                Msg = Msg + Encoding.ASCII.GetString(BigMsg, 0, dpSkt.Receive(BigMsg))
                 ix = InStr(Msg, "END")
             Catch
             End Try
@@ -396,7 +404,7 @@ Public Class Ntrip
         Return True
     End Function
     ''' <summary>
-    ''' Returns Nothing when no bytes are queued or the socket cannot be queried.
+    ''' Returns Nothing when no bytes are queued or the socket cannot be queried or read.
     ''' </summary>
     Public Function ReadSync() As Byte()
         Dim rep() As Byte
@@ -415,7 +423,7 @@ Public Class Ntrip
             Rtr = DipSkt.Receive(rep)
             Return rep
         Catch ex As Exception
-            Return rep
+            Return Nothing
         End Try
     End Function
     Public Function OpenNtrip() As Boolean
@@ -434,7 +442,13 @@ Public Class Ntrip
         Catch ex As Exception
         End Try
 
-        Dim ipepS As New IPEndPoint(IPAddress.Parse(_Ipadr), _Prt)
+        Dim ipepS As IPEndPoint
+        ' A name that didn't resolve is not an address either.
+        Try
+            ipepS = New IPEndPoint(IPAddress.Parse(_Ipadr), _Prt)
+        Catch
+            Return False
+        End Try
         DipSkt = New System.Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
         DipSkt.ReceiveTimeout = 10000
         DipSkt.SendTimeout = 2000
@@ -442,8 +456,9 @@ Public Class Ntrip
         DipSkt.ReceiveBufferSize = 16384
         Connectdone.Reset()
         Try
-            DipSkt.BeginConnect(ipepS, AddressOf OpenOk, DipSkt)
+            ' Cleared first: OpenOk can run before BeginConnect returns.
             ConnectionOk = False
+            DipSkt.BeginConnect(ipepS, AddressOf OpenOk, DipSkt)
             Dim Tcnx As New Thread(AddressOf ConnectTimeOut)
             Tcnx.Start()
         Catch ex As Exception

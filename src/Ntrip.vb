@@ -122,9 +122,11 @@ Public Class Ntrip
 
 
             ' The doubled CRLF ends the header block, so the GGA line below follows it as the
-            ' first data after the headers. Without credentials, no empty line is written.
+            ' first data after the headers. Without credentials, the empty line follows Host.
             Header = Header & "Authorization: Basic " & passwd & Fst & Fst
 
+        Else
+            Header = Header & Fst
         End If
         'Pour le cas v1 rsynch
         If _GGA <> "" Then Header = Header & _GGA & Fst
@@ -177,6 +179,7 @@ Public Class Ntrip
         Try
             DipSkt.BeginSend(By, 0, By.Length, SocketFlags.None, New AsyncCallback(AddressOf HaveBeenSend), state)
         Catch
+            RaiseEvent NtripAccepted(Me, "Nok", "No Connection !")
         End Try
 
     End Sub
@@ -268,6 +271,8 @@ Public Class Ntrip
             DipSkt = worksocket
         Catch
             MsgBox("Socket Error !", MsgBoxStyle.Critical, "Briraria GNSS Tools")
+            ' The caller closes the link on this answer.
+            RaiseEvent NtripAccepted(Me, "Nok", "Socket Error !")
             Exit Sub
         End Try
 
@@ -314,6 +319,7 @@ Public Class Ntrip
         Try
             RxBytes = DipSkt.EndReceive(result)
         Catch
+            If WaitForAnswer Then RaiseEvent NtripAccepted(Me, "Nok", "No Connection !")
             Exit Sub
         End Try
 
@@ -334,9 +340,10 @@ Public Class Ntrip
                     RaiseEvent NtripAccepted(Me, "Nok", "UNAUTHORIZED")
                 ElseIf S.Contains("OK") Then
                     RaiseEvent NtripAccepted(Me, "Ok", "AUTHORIZED")
+                    _Run = True
 
                     ' Rsynch uses the polling thread; otherwise the CorrectionReceived chain
-                    ' delivers data. _Run is not set on either path.
+                    ' delivers data.
                     If _Rsynch = True Then
                         Stat = True
                         Dim td As New Thread(AddressOf GetDtaSkt)
@@ -385,10 +392,10 @@ Public Class Ntrip
         End If
         Recdone.Set()
         Try
-            ' The receive is re-posted even after a failed or empty read. The chain only stops
-            ' when BeginReceive throws, as after CloseDip.
+            ' The receive is re-posted after data. A failed or empty read means the caster or
+            ' CloseDip ended the link, so the link is closed and the chain stops.
             Array.Clear(state.buffer, 0, 2048)
-            DipSkt.BeginReceive(state.buffer, 0, 2048, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state)
+            If RxBytes > 0 Then DipSkt.BeginReceive(state.buffer, 0, 2048, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state) Else CloseDip()
         Catch
         End Try
     End Sub
@@ -405,8 +412,7 @@ Public Class Ntrip
             If x > 50 Then
                 Dim Ta(x - 1) As Byte
                 x = DipSkt.Receive(Ta)
-                ' A read of 512 bytes or more is taken off the socket but never raised.
-                If Ta.Length < 512 Then RaiseEvent DipRec(Me, Ta)
+                RaiseEvent DipRec(Me, Ta)
 
             End If
             Thread.Sleep(500)
@@ -473,9 +479,9 @@ Public Class Ntrip
         While wo = 0 And Tout <= 10000
             Application.DoEvents()
             Try
+                ' The buffer is one byte longer than Available; only the bytes received are kept.
                 By = New Byte(Worksocket.Available) {}
-                Worksocket.Receive(By)
-                Rep = Rep & System.Text.Encoding.ASCII.GetString(By, 0, By.Length)
+                Rep = Rep & System.Text.Encoding.ASCII.GetString(By, 0, Worksocket.Receive(By))
                 ' InStr is 1-based and returns 0 when absent, so any match ends the loop.
                 wo = InStr(Rep, "END")
             Catch
@@ -510,7 +516,7 @@ Public Class Ntrip
         Trec.Start()
     End Sub
     Public Function KillTrec() As Boolean
-        If Trec.IsAlive Then Trec.Abort()
+        If Trec IsNot Nothing AndAlso Trec.IsAlive Then Trec.Abort()
         Return True
     End Function
 
@@ -554,8 +560,7 @@ Public Class Ntrip
 
     End Function
     ''' <summary>
-    ''' Returns Nothing when nothing is waiting or the socket has failed. On a receive error, the
-    ''' unfilled buffer is still returned.
+    ''' Returns Nothing when nothing is waiting or the socket has failed.
     ''' </summary>
     Public Function ReadSync() As Byte() 'Lis tien sans jamais revenir a rien avec Read asynch
         Dim Abuf() As Byte
@@ -577,7 +582,7 @@ Public Class Ntrip
             MaxLg = DipSkt.Receive(Abuf)
             Return Abuf
         Catch ex As Exception
-            Return Abuf
+            Return Nothing
 
         End Try
 

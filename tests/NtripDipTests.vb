@@ -71,6 +71,7 @@ Public Class NtripDipTests
                             Press(w, "Button1Click")
                             Assert.True(WaitFor(Function() table IsNot Nothing), Status(w))
                             Assert.Contains("ENDSOURCETABLE", table)
+                            Assert.DoesNotContain(vbNullChar, table)
                             Assert.Equal(Mnt, Run(Function() CStr(CType(GetField(w, "listBox1"), ListBox).Items(0))))
                         End Sub)
     End Sub
@@ -123,6 +124,39 @@ Public Class NtripDipTests
                             Run(Sub() w.Close())
                             File.Delete(Path.Combine(Application.StartupPath, "NtripDip.ini"))
                         End Sub)
+    End Sub
+
+    ' A caster that answers once the request's header block has ended, then goes away.
+    <Fact>
+    Public Sub LoginWithoutUserEndsItsHeadersAndACasterGoneEndsTheStream()
+        Dim srv As New TcpListener(IPAddress.Loopback, 22161)
+        srv.Start()
+        Dim main As MainForm = StartMain()
+        Try
+            Dim w As NtripDip = Window(main, 0, "22161")
+            Dim ntr As Ntrip = CType(GetField(w, "Ntr"), Ntrip)
+            Run(Sub() CType(GetField(w, "textBox3"), Control).Text = "")
+            Press(w, "Button4Click")
+            Using c As TcpClient = srv.AcceptTcpClient()
+                c.ReceiveTimeout = 5000
+                Dim asked As String = ""
+                Dim buf(4095) As Byte
+                Dim n As Integer
+                Do
+                    n = c.GetStream().Read(buf, 0, buf.Length)
+                    asked &= Text.Encoding.ASCII.GetString(buf, 0, n)
+                Loop Until n = 0 Or asked.Contains(vbCrLf & vbCrLf)
+                Assert.StartsWith("GET /MNT HTTP/1.1", asked)
+                Assert.DoesNotContain("Authorization", asked)
+                c.GetStream().Write(Text.Encoding.ASCII.GetBytes("ICY 200 OK" & vbCrLf), 0, 12)
+                Assert.True(WaitFor(Function() Status(w) = "NTRIP accepted"), Status(w))
+                Assert.True(WaitFor(Function() ntr.IsRunning))
+            End Using
+            Assert.True(WaitFor(Function() Not ntr.IsRunning))
+        Finally
+            CloseMain(main)
+            srv.Stop()
+        End Try
     End Sub
 
     <Fact>
