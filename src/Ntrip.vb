@@ -404,19 +404,23 @@ Public Class Ntrip
     Private Sub GetDtaSkt()
         Dim x As Integer = 0
 
-        ' Stops at the first pass after CloseDip clears Stat, which is at most 500 ms later.
-        While Stat = True
-            x = DipSkt.Available
+        ' Stops at the first pass after CloseDip clears Stat, which is at most 500 ms later, or
+        ' when CloseDip closes the socket under a pass.
+        Try
+            While Stat = True
+                x = DipSkt.Available
 
-            ' Fewer than 51 waiting bytes stay in the socket until a later pass.
-            If x > 50 Then
-                Dim Ta(x - 1) As Byte
-                x = DipSkt.Receive(Ta)
-                RaiseEvent DipRec(Me, Ta)
+                ' Fewer than 51 waiting bytes stay in the socket until a later pass.
+                If x > 50 Then
+                    Dim Ta(x - 1) As Byte
+                    x = DipSkt.Receive(Ta)
+                    RaiseEvent DipRec(Me, Ta)
 
-            End If
-            Thread.Sleep(500)
-        End While
+                End If
+                Thread.Sleep(500)
+            End While
+        Catch
+        End Try
     End Sub
 
     'Attente et verif de l avenement de la socket definie par Connect
