@@ -47,7 +47,7 @@ Public Class MainForm
         Dim Ports() As String = IO.Ports.SerialPort.GetPortNames
         Dim sPort As String
         For Each sPort In Ports
-            toolStripComboBox1.Items.Add(CType(sPort, Object))
+            toolStripComboBox1.Items.Add(sPort)
         Next
         Dim Key As String = "VSPE_ACTIVATION_KEY_32BIT"
         ' The activation key depends on OS bitness.
@@ -470,8 +470,6 @@ Public Class MainForm
     ''' </summary>
     Private Sub ReadCfg()
         Dim CfgFile As String = Application.StartupPath & "\BRIRARIA.ini"
-        Dim reader As String
-        Dim tmpBool As Boolean
         Dim Evt As System.EventArgs = Nothing
         If Not File.Exists(CfgFile) Then Exit Sub
         Dim CfgReader As New StreamReader(CfgFile)
@@ -484,14 +482,10 @@ Public Class MainForm
             Hunits = CDbl(CfgReader.ReadLine)
             Href = CfgReader.ReadLine
             Aoffset = CDbl(CfgReader.ReadLine)
-            reader = CfgReader.ReadLine
-            tmpBool = CBool(reader)
             ' The alarm window is reopened at startup if it was open when the settings were saved.
-            If tmpBool Then ToolStripButton9Click(Me, Evt)
-            reader = CfgReader.ReadLine
-            IsTcp = CBool(reader)
-            reader = CfgReader.ReadLine
-            TcpPort = CInt(reader)
+            If CBool(CfgReader.ReadLine) Then ToolStripButton9Click(Me, Evt)
+            IsTcp = CBool(CfgReader.ReadLine)
+            TcpPort = CInt(CfgReader.ReadLine)
         Catch
         End Try
         CfgReader.Close()
@@ -695,7 +689,6 @@ Public Class MainForm
         Dim reader As StreamReader = Nothing
         Dim respfromsrv As String = "Not available"
         Dim NewVersion As String()
-        Dim DidPrevented As Boolean = False
         Dim address As String = "http://updates.example/ToolsVersion.php"
 
         Try

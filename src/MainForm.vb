@@ -63,7 +63,7 @@ Public Class MainForm
         Next
         ' Setting Text raises TextChanged, which copies the name into MainPortName.
         toolStripComboBox1.Text = MainPortName
-        toolStripComboBox2.Text = (MainPortSpeed).ToString
+        toolStripComboBox2.Text = MainPortSpeed.ToString
 
         '''''''''''''''''''''''''''''''''''' W/ License Code '''''''''''''''''''''''''''''''''
         Eept = "<VSPE_ACTIVATION_KEY_X86>"
@@ -253,9 +253,7 @@ Public Class MainForm
             ' so connecting goes on.
             Try
                 myPort = GetBluetoothPort()
-            Catch ex As Exception
-                Dim ee As Exception
-                ee = ex
+            Catch
             End Try
             If myPort IsNot Nothing Then
                 For Each s As String In myPort
@@ -455,8 +453,7 @@ Public Class MainForm
     ''' Trait Nmea buffer
     ''' </summary>
     Private Sub SerDataArrTest(ByVal Buffer As String)
-        Dim Tdata As String = Buffer
-        Dim Tab() As String = Tdata.Split(",")
+        Dim Tab() As String = Buffer.Split(",")
         Static NmeaBuff As String = ""
         ''''Required for Ntrip Nmea: last line end with *xx\r\n 
         ' else waiting for next ,which we do not receive !!! not yet treated
@@ -721,11 +718,11 @@ Public Class MainForm
         Try ''' Esc exception if no connected com
             ' Lines must be read in the order WriteCfg writes them. An index that no longer fits
             ' the port list throws, and every later setting then keeps its default.
-            toolStripComboBox1.SelectedIndex = CInt((Sreader.ReadLine()))
-            toolStripComboBox2.SelectedIndex = CInt((Sreader.ReadLine()))
+            toolStripComboBox1.SelectedIndex = CInt(Sreader.ReadLine())
+            toolStripComboBox2.SelectedIndex = CInt(Sreader.ReadLine())
             ' Numbers are written and read with the current culture, so a file moved between
             ' cultures with different decimal marks may not parse.
-            Hunits = CDbl((Sreader.ReadLine()))
+            Hunits = CDbl(Sreader.ReadLine())
             Href = Sreader.ReadLine()
             Aoffset = CDbl(Sreader.ReadLine())
             ' Reopens the alarm window if it was open at the last exit.
@@ -823,7 +820,6 @@ Public Class MainForm
         Dim pos2 As Integer
         Dim pos1 As Integer
         Dim Answr As MsgBoxResult
-        Dim FwebTest As Boolean = False
         Dim ThisVer() As String
 
         Dim adresse As String = "http://updates.example/ToolsVersion.php"

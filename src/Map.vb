@@ -239,13 +239,12 @@ Public Class Map
     ' --------------------------------------------------------
 
     Private Sub Display()
-        Dim Lat, Lon, Alt As Double
+        Dim Lat, Lon As Double
         Dim Xc, Yc As Double
         Dim ColorP1 As UInt32
         ' Fields 2 to 5 are latitude, N/S, longitude and E/W. The sentence must have at least
         ' three fields, or indexing field 2 throws.
         Dim TrameASC() As String = _GGA.Split(",")
-        Dim Hgeoid As Double
 
         ColorP1 = Convert.ToUInt32(RGB(0, 0, 255))
         ' An empty latitude field means no fix. Nothing is drawn or recentred, and Lat/Lon stay
@@ -280,7 +279,6 @@ Public Class Map
     '   pour afficher les points depuis le log externe
     ' --------------------------------------------------------
     Public Sub Logger1NewDtaList(ByVal DtaList() As String)
-        Dim Lat, Lon As Double
         Dim ColorP1 As UInt32
         Dim X, Y As Double
         Dim Tdata() As String
@@ -373,8 +371,6 @@ Public Class Map
 
 
             axMap1.MapUnits = MapWinGIS.tkUnitsOfMeasure.umMeters
-
-            pLayer = New MapWinGIS.ShapefileClass
 
             ' Open the vector layer with the MapWinGIS.
             pLayer.Open(openFileDialog1.FileName, Nothing)

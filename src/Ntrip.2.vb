@@ -84,14 +84,13 @@ Public Class Ntrip
     Private Function CreateRequest(strRequest As String) As Byte()
         Dim req As String
         Dim endLine As String = vbCrLf
-        endLine = Chr(13) & Chr(10)
         req = "GET /" + strRequest + " HTTP/1.1" + endLine
         req = req + "User-Agent: NTRIP SxBlueGPS/V-1.3.x" + endLine
         req = req + "Host: " + _Ipadr + endLine
         If _Usr IsNot Nothing AndAlso _Usr <> "" Then
             Dim strHash As String
             ' Basic authentication sends Base64 of "user:password"; e.g. "a:b" becomes "YTpi".
-            strHash = ToBase64("" + _Usr + ":" + _Pwd + "")
+            strHash = ToBase64(_Usr + ":" + _Pwd)
             ' With credentials the blank line ending the header follows Authorization; without
             ' them a single CRLF ends it. Any GGA sentence is then sent after the header.
             req = req + "Authorization: Basic " + strHash + endLine + endLine
@@ -103,8 +102,7 @@ Public Class Ntrip
     End Function
     Private Function ToBase64(str As String) As String
         Dim enc As Encoding = Encoding.ASCII
-        Dim buff As Byte() = New [Byte](enc.GetByteCount(str)) {}
-        buff = enc.GetBytes(str)
+        Dim buff As Byte() = enc.GetBytes(str)
         Return Convert.ToBase64String(buff, 0, buff.Length)
     End Function
     Private Sub ImgIsopen()
@@ -113,10 +111,9 @@ Public Class Ntrip
             Exit Sub
         End If
         Dim req() As Byte
-        Dim Strgl As String = _Src
         ' _Src must hold at least two ";"-separated fields; the second is used as the request
         ' path, and fewer fields throw IndexOutOfRangeException.
-        Dim Src() As String = Strgl.Split(";")
+        Dim Src() As String = _Src.Split(";")
         Dim Srct As String = Src(1)
         req = CreateRequest(Srct)
 
@@ -142,8 +139,7 @@ Public Class Ntrip
         End If
         Dim delay As Integer = 0, ix As Integer = 0, BigMsg() As Byte = Nothing
         Dim Msg As String = "", strtTime As DateTime = DateTime.Now
-        Dim Strgl As String = _Src
-        Dim Src() As String = Strgl.Split(";")
+        Dim Src() As String = _Src.Split(";")
         Dim Srct As String = Src(1)
         Dim RTxt As String = ""
         DipSkt.Send(CreateRequest(Srct), CreateRequest(Srct).Length, SocketFlags.None)
@@ -215,7 +211,7 @@ Public Class Ntrip
         DipSkt = state.Worksocket
         ' A send that failed (caster gone, socket closed) must not throw on this pool thread.
         Try
-            Dim bytesSent As Integer = DipSkt.EndSend(result)
+            DipSkt.EndSend(result)
         Catch
         End Try
         SendDone.Set()

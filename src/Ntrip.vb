@@ -108,8 +108,7 @@ Public Class Ntrip
         'et la transforme en tablef Bytes pour l envoi
         Dim Header As String
         Dim passwd As String
-        Dim Fst As String = vbCrLf
-        Fst = vbCrLf 'CHR(10) avec vbLf (pas OK !!!)
+        Dim Fst As String = vbCrLf 'CHR(10) avec vbLf (pas OK !!!)
 
         Header = "GET /" & strRequest & " HTTP/1.1" & Fst
 
@@ -139,8 +138,7 @@ Public Class Ntrip
     Private Function ToBase64(ByVal str As String) As String
 
         Dim ae As System.Text.Encoding = System.Text.Encoding.ASCII
-        Dim ab(ae.GetByteCount(str)) As Byte
-        ab = ae.GetBytes(str)
+        Dim ab() As Byte = ae.GetBytes(str)
         Return Convert.ToBase64String(ab, 0, ab.Length)
 
     End Function
@@ -283,14 +281,13 @@ Public Class Ntrip
     Private Sub HaveBeenSend(ByVal result As IAsyncResult)
         'Provient du send dans ImgIsopen pour detection  de la bonne connexions
 
-        Dim bytesSent As Integer
         Dim state As StateObject = CType(result.AsyncState, StateObject)
         DipSkt = state.Worksocket
 
         'Comtine par le Send apres connect pour envoi du requestt
         ' A send that failed (caster gone, socket closed) must not throw on this pool thread.
         Try
-            bytesSent = DipSkt.EndSend(result)
+            DipSkt.EndSend(result)
         Catch
         End Try
         SendDone.Set()
