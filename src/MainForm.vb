@@ -633,8 +633,8 @@ Public Class MainForm
             ToFrom = "N/A"
             Rd = ToFrom
         End If
-        ' Blocks of 4096 bytes or more are not sent, matching WriteBufferSize.
-        If serialPort1.IsOpen And Tsend.Length < 4096 Then
+        ' Blocks as large as the write buffer or larger are not sent.
+        If serialPort1.IsOpen And Tsend.Length < serialPort1.WriteBufferSize Then
             Try
                 ' Unsent earlier correction bytes are discarded so that only the newest block goes
                 ' out.

@@ -171,7 +171,7 @@ Public Class Ntrip
         Dim state As New StateObject()
         state.Worksocket = DipSkt
         'Pour la reception du renvoi ok end unauthorize
-        DipSkt.BeginReceive(state.buffer, 0, 2048, SocketFlags.None, New AsyncCallback(AddressOf HaveBeenReceived), state)
+        DipSkt.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, New AsyncCallback(AddressOf HaveBeenReceived), state)
         'Then send
         Thread.Sleep(100)
         Try
@@ -347,7 +347,7 @@ Public Class Ntrip
                         td.Start()
                     Else
                         state.Worksocket = DipSkt
-                        DipSkt.BeginReceive(state.buffer, 0, 2048, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state)
+                        DipSkt.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state)
 
                     End If
                 End If
@@ -380,7 +380,7 @@ Public Class Ntrip
 
         If RxBytes > 0 Then
             ' Copies exactly the bytes received, so handlers get a fresh array and never the
-            ' reused 2048-byte buffer.
+            ' reused receive buffer.
             ReDim RxByt(RxBytes - 1)
             Array.Copy(state.buffer, RxByt, RxBytes)
 
@@ -391,8 +391,8 @@ Public Class Ntrip
         Try
             ' The receive is re-posted after data. A failed or empty read means the caster or
             ' CloseDip ended the link, so the link is closed and the chain stops.
-            Array.Clear(state.buffer, 0, 2048)
-            If RxBytes > 0 Then DipSkt.BeginReceive(state.buffer, 0, 2048, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state) Else CloseDip()
+            Array.Clear(state.buffer, 0, StateObject.BufferSize)
+            If RxBytes > 0 Then DipSkt.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, New AsyncCallback(AddressOf CorrectionReceived), state) Else CloseDip()
         Catch
         End Try
     End Sub

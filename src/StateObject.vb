@@ -5,7 +5,7 @@ Imports System.Text
 Public Class StateObject
     ' Client socket.
     Public Worksocket As Socket = Nothing
-    ' Size of receive buffer: Ntrip posts its receives for 2048 bytes.
+    ' Size of receive buffer.
     Public Const BufferSize As Integer = 2048
     ' Receive buffer.
     Public buffer(BufferSize) As Byte
