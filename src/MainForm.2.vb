@@ -106,7 +106,7 @@ Public Class MainForm
                 End If
             Else
                 TcpServ = New TcpServ
-                TcpServ.PortToList = TcpPort
+                TcpServ.PortToListen = TcpPort
                 If Not TcpServ.StartListen() Then
                     MsgBox("Unable to start TCP/IP Server !", MsgBoxStyle.Critical, "BRIRARIA GNSS Tools")
                 Else

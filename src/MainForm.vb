@@ -283,7 +283,7 @@ Public Class MainForm
             Else
                 If TcpServ Is Nothing Then
                     TcpServ = New TcpServ
-                    TcpServ.PortToList = TcpPort
+                    TcpServ.PortToListen = TcpPort
                     If Not TcpServ.StartListen Then
                         MsgBox("Unable to start TCP/IP Server !", MsgBoxStyle.Critical, "BRIRARIA GNSS Tools")
                     Else
@@ -512,17 +512,17 @@ Public Class MainForm
 
     End Sub
     Private Sub SerialPort1PinChanged(ByVal sender As Object, ByVal e As System.IO.Ports.SerialPinChangedEventArgs)
-        Dim SerConnested As Boolean = False
+        Dim SerConnected As Boolean = False
         Dim Result As MsgBoxResult
         Try
             ' A false carrier-detect is taken as a lost link. If the state can't be read, nothing
             ' is done.
-            SerConnested = serialPort1.CDHolding
+            SerConnected = serialPort1.CDHolding
         Catch
             Exit Sub
         End Try
 
-        If Not SerConnested Then
+        If Not SerConnected Then
             Result = MsgBox("BlueTooth connection lost !" & vbCrLf & "try reconnect ?", MsgBoxStyle.RetryCancel, "")
             If Result = MsgBoxResult.Cancel Then
                 CloseSerial()
@@ -987,7 +987,7 @@ Public Class MainForm
         If serialPort2.IsOpen Then CloseVport()
         If TcpServ Is Nothing Then
             TcpServ = New TcpServ
-            TcpServ.PortToList = TcpPort
+            TcpServ.PortToListen = TcpPort
         End If
         If Not TcpServ.StartListen Then
             MsgBox("Unable to start TCP/IP Server !", MsgBoxStyle.Critical, "BRIRARIA GNSS Tools")

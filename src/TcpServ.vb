@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.Text
 
 ''' <summary>
-''' Local TCP server for the NMEA output (TCP mode): listens on 127.0.0.1 at PortToList, accepts
+''' Local TCP server for the NMEA output (TCP mode): listens on 127.0.0.1 at PortToListen, accepts
 ''' any number of clients in the background and writes each SendData text to all of them.
 ''' Accepts complete on socket callbacks; SendData and StopServer run on the UI thread.
 ''' </summary>
@@ -13,7 +13,7 @@ Public Class TcpServ
     Dim Listener As Socket = Nothing
     Dim Clients As New List(Of Socket)
 
-    Public WriteOnly Property PortToList() As Integer
+    Public WriteOnly Property PortToListen() As Integer
         Set(ByVal value As Integer)
             _Port = value
         End Set

@@ -135,7 +135,7 @@ Public Class TcpServTests
                     Assert.Equal(3, Lines(c, 9).Split({Gga}, StringSplitOptions.None).Length - 1)
                     ' A second server on the busy port.
                     Dim other As New TcpServ
-                    other.PortToList = 23220
+                    other.PortToListen = 23220
                     Assert.False(other.StartListen())
                     ' Disconnect closes the listener and the clients.
                     Run(Sub() main.ToolStripButton2Click(main, EventArgs.Empty))

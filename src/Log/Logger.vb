@@ -13,7 +13,7 @@ Namespace Log
         Private _Aoffset As Double
         Private _SoftName As String
         Private HasFix As Boolean
-        Private Lat, Lon, Height As Double
+        Private Lat, Lon, FixHeight As Double
         ' Empty until a GST arrives.
         Private Accuracy As String = ""
 
@@ -49,10 +49,10 @@ Namespace Log
                 If Not HasFix Then Exit Property
                 Lat = InfoGNSS.Degrees(Fields(2), Fields(3))
                 Lon = InfoGNSS.Degrees(Fields(4), Fields(5))
-                Height = InfoGNSS.GgaHeight(Fields, _Href, _Hunit, _Aoffset)
+                FixHeight = InfoGNSS.GgaHeight(Fields, _Href, _Hunit, _Aoffset)
                 label6.Text = Lat.ToString("0.0000000", CultureInfo.InvariantCulture) & "°"
                 label7.Text = Lon.ToString("0.0000000", CultureInfo.InvariantCulture) & "°"
-                label8.Text = Height.ToString("0.000", CultureInfo.InvariantCulture) & If(_Hunit = 1, " m", " ft")
+                label8.Text = FixHeight.ToString("0.000", CultureInfo.InvariantCulture) & If(_Hunit = 1, " m", " ft")
             End Set
         End Property
 
@@ -112,7 +112,7 @@ Namespace Log
             File.AppendAllText(PointsFile(), String.Join(",", textBox1.Text.Trim(),
                 Lat.ToString("0.00000000", CultureInfo.InvariantCulture),
                 Lon.ToString("0.00000000", CultureInfo.InvariantCulture),
-                Height.ToString("0.000", CultureInfo.InvariantCulture), Accuracy) & vbCrLf)
+                FixHeight.ToString("0.000", CultureInfo.InvariantCulture), Accuracy) & vbCrLf)
             LoadPt()
         End Sub
 
