@@ -625,14 +625,6 @@ Public Class MainForm
         toolStripButton6.Enabled = True
     End Sub
     Private Sub TcpDtaSend(ByVal Tsend As Byte())
-        Dim ToFrom, Rd As String
-        If serialPort1.IsOpen Then
-            Rd = serialPort1.BytesToWrite.ToString
-            ToFrom = serialPort1.BytesToRead.ToString
-        Else
-            ToFrom = "N/A"
-            Rd = ToFrom
-        End If
         ' Blocks as large as the write buffer or larger are not sent.
         If serialPort1.IsOpen And Tsend.Length < serialPort1.WriteBufferSize Then
             Try
