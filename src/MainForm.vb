@@ -571,10 +571,10 @@ Public Class MainForm
     Private Sub Timer2Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Static WtchDogOut As Boolean = False ' Not yet write
         Static Nbrexp As Integer
-        Dim vabs As Long
+        Dim elapsed As Long
         ' Seconds since the last sentence. Timer2 ticks every 1000 ms.
-        vabs = DateDiff("s", SerialWatcher, Now())
-        If vabs > 5 And WtchDogOut = False Then
+        elapsed = DateDiff("s", SerialWatcher, Now())
+        If elapsed > 5 And WtchDogOut = False Then
             ' reset port'
             Nbrexp += 1
             CloseSerial()
@@ -749,21 +749,21 @@ Public Class MainForm
 #End Region
     Private Function CreateVport(ByVal Bnum As String) As Boolean
         ''' Take the first COM number not in port list
-        Dim strr As String
-        Dim qq As String() = System.IO.Ports.SerialPort.GetPortNames()
+        Dim deviceParams As String
+        Dim portNames As String() = System.IO.Ports.SerialPort.GetPortNames()
         Dim i As Integer = 1
         ' Takes the lowest COMn not already present. With COM1 and COM3 present, COM2 is created.
-        While Array.IndexOf(qq, "COM" + i.ToString) <> -1
+        While Array.IndexOf(portNames, "COM" + i.ToString) <> -1
             i += 1
         End While
         Dim Resp As Integer
         ' The device parameter string starts with the chosen port number.
-        strr = i.ToString + ";0"
+        deviceParams = i.ToString + ";0"
         Try
             Resp = vsp.vspe_initialize()
             Resp = vsp.vspe_stopEmulation()
             Resp = vsp.vspe_destroyAllDevices()
-            Resp = vsp.vspe_createDevice("Connector", strr)
+            Resp = vsp.vspe_createDevice("Connector", deviceParams)
             Resp = vsp.vspe_startEmulation()
             MsgBox("Virtual COM" + i.ToString + " Created", MsgBoxStyle.Information, "BRIRARIA GNSS Tools")
             serialPort2.PortName = "COM" + i.ToString
@@ -893,7 +893,7 @@ Public Class MainForm
         Return comPorts.ToArray()
     End Function
     Private Function GetBluetoothRegistryName(ByVal address As String) As String
-        Dim bluetoothEmpty As String = ""
+        Dim bluetoothName As String = ""
         Dim bluetoothBasePath As String = "SYSTEM\CurrentControlSet\Services\BTHPORT\Parameters\Devices"
         Dim devicePath As String = String.Format("{0}\{1}", bluetoothBasePath, address)
         ' A missing registry key gives "". The name is stored as bytes and decoded with the system
@@ -904,12 +904,12 @@ Public Class MainForm
                 Dim byteArray As Byte() = TryCast(name, Byte())
 
                 If byteArray IsNot Nothing Then
-                    bluetoothEmpty = System.Text.Encoding.Default.GetString(byteArray)
+                    bluetoothName = System.Text.Encoding.Default.GetString(byteArray)
                 End If
             End If
         End Using
 
-        Return bluetoothEmpty
+        Return bluetoothName
     End Function
 
     Private Sub GetBt()
