@@ -107,7 +107,7 @@ Public Class Ntrip
         'Cette function crée une string complete pour le request du rover a envoyer au server Ntrip SOurceTable
         'et la transforme en tablef Bytes pour l envoi
         Dim Header As String
-        Dim passwd As String
+        Dim credentials As String
         Dim Fst As String = vbCrLf 'CHR(10) avec vbLf (pas OK !!!)
 
         Header = "GET /" & strRequest & " HTTP/1.1" & Fst
@@ -117,12 +117,12 @@ Public Class Ntrip
 
 
         If Not _Usr Is Nothing AndAlso _Usr <> "" Then
-            passwd = ToBase64(_Usr & ":" & _Pwd)
+            credentials = ToBase64(_Usr & ":" & _Pwd)
 
 
             ' The doubled CRLF ends the header block, so the GGA line below follows it as the
             ' first data after the headers. Without credentials, the empty line follows Host.
-            Header = Header & "Authorization: Basic " & passwd & Fst & Fst
+            Header = Header & "Authorization: Basic " & credentials & Fst & Fst
 
         Else
             Header = Header & Fst
